@@ -1,0 +1,206 @@
+Imports System.Data.SqlClient
+Imports System.Web
+Public Class PaymentCreditCard
+    Inherits System.Web.UI.Page
+    Public currency As String
+    Public paypalid As String
+    Dim SQLStr As String
+    Dim ConnString As String = "Data Source=localhost;Initial Catalog=EasyPOS;Integrated Security=True"
+    Dim SQLConn As New SqlConnection
+    Dim SQLCmd As New SqlCommand
+    Dim SQLattempt As Object = 0
+    Public saleid As Long
+    Public saleidstring As String
+    Public userstring As String
+    Public pricestring As String
+Private companyname As String
+
+
+    Protected Sub Back_Click(sender As Object, e As EventArgs)
+        Response.Redirect("Paymentgateway.aspx")
+    End Sub
+    Protected Sub Page_Load(sender As Object, e As System.EventArgs) Handles Me.Load
+        SQLConn.ConnectionString = ConnString
+        SQLCmd = New SqlCommand("SELECT currency, paypalid, CompanyName from settings", SQLConn)
+        SQLConn.Open()
+        Dim SQLReader As SqlDataReader = SQLCmd.ExecuteReader()
+        While SQLReader.Read()
+            currency = (SQLReader.GetString(0))
+            paypalid = (SQLReader.GetString(1))
+            companyname = (SQLReader.GetString(2))
+        End While
+        SQLReader.Close()
+        SQLConn.Close()
+
+        saleid = 1
+        SQLConn.Open()
+        SQLCmd = New SqlCommand("SELECT max(saleid) from web_saleshistory", SQLConn)
+        Dim SQLReader2 As SqlDataReader = SQLCmd.ExecuteReader()
+        While SQLReader2.Read()
+            If SQLReader2.IsDBNull(0) = True Then
+                saleid = 1
+            Else
+                saleid = Int64.Parse(SQLReader2.GetString(0)) + 1
+            End If
+
+        End While
+        SQLReader2.Close()
+        SQLConn.Close()
+
+        HttpContext.Current.Session("saleid") = saleid.ToString
+        saleidstring = "0000000000".Substring(0, Math.Max(0, 10 - saleid.ToString.Length)) + saleid.ToString
+
+        saleidbox.Text = saleid.ToString
+
+        userstring = HttpContext.Current.Session("user")
+        pricestring = HttpContext.Current.Session("price")
+        If pricestring Is Nothing Then
+            Response.Redirect("Default.aspx")
+            pricestring = "00.00"
+        Else
+            saleidbox.Text = "Sale ID = " & saleid
+            totalbox.Text = "Total = " & currency & " $" & pricestring
+        End If
+
+
+    End Sub
+    Public Sub Updatesql()
+        HttpContext.Current.Session("success") = "yes"
+
+        Dim customerdetails = HttpContext.Current.Session("user").split("|")
+
+        Dim customeridtext = customerdetails(0)
+        Dim customernametext = customerdetails(4) + " " + customerdetails(5)
+        Dim Sendtosessiontext = customerdetails(10)
+
+        Dim cemailtext As Object
+        cemailtext = customerdetails(1)
+
+        Dim shippingdetails = HttpContext.Current.Session("shippinginfo").split("|")
+
+
+        Dim shippingtypetext = shippingdetails(0)
+        Dim semailtext = shippingdetails(1)
+        Dim shippingaddresstext = shippingdetails(2)
+        Dim shippingcitytext = shippingdetails(3)
+        Dim shippingstatetext = shippingdetails(4)
+        Dim shippingcountrytext = shippingdetails(5)
+        Dim sphonetext = shippingdetails(6)
+
+
+        Dim carttext As Array
+        carttext = HttpContext.Current.Session("itemsincart").split("|")
+
+        Dim costdetails = HttpContext.Current.Session("costs").split("|")
+        Dim cartcost As Decimal
+        cartcost = Decimal.Parse(costdetails(0))
+
+        Dim paymenttypetext As String
+        paymenttypetext = costdetails(1)
+
+        Dim shippingcost As Decimal
+        shippingcost = Decimal.Parse(costdetails(2))
+
+        Dim gst As Decimal
+        gst = Decimal.Parse(costdetails(3))
+
+        Dim paymenttypesession As Object
+        paymenttypesession = HttpContext.Current.Session("paymenttype")
+
+        ' Now get a connection to the database
+        If Int32.Parse(SQLattempt) < 5 Then
+
+            Try
+                Dim datetoday = DateTime.Now
+                SQLConn.Open()
+                SQLCmd = New SqlCommand("Insert into web_salesheader (saleid,customerid,customername,address,city,state,country,sendto,shippingtype,shippingcost,cartcost,totalcost,paymenttype,proccessing,semail,sphone,cemail,cphone,etntotal,date) VALUES (@saleid,@customerid,@customername,@address,@city,@state,@country,@sendto,@shippingtype,@shippingcost,@cartcost,@totalcost,@paymenttype,'Unprocessed',@semail,@sphone,@cemail,@cphone,0,@date)", SQLConn)
+                SQLCmd.Parameters.AddWithValue("@saleid", saleidstring.ToString)
+                SQLCmd.Parameters.AddWithValue("@customerid", customeridtext.ToString)
+                SQLCmd.Parameters.AddWithValue("@customername", customernametext)
+                SQLCmd.Parameters.AddWithValue("@address", semailtext.ToString)
+                SQLCmd.Parameters.AddWithValue("@city", shippingaddresstext.ToString)
+                SQLCmd.Parameters.AddWithValue("@state", shippingcitytext.ToString)
+                SQLCmd.Parameters.AddWithValue("@country", shippingstatetext)
+                SQLCmd.Parameters.AddWithValue("@sendto", shippingtypetext.ToString)
+                SQLCmd.Parameters.AddWithValue("@shippingtype", paymenttypetext.ToString)
+                SQLCmd.Parameters.AddWithValue("@shippingcost", shippingcost)
+                SQLCmd.Parameters.AddWithValue("@cartcost", cartcost)
+                SQLCmd.Parameters.AddWithValue("@totalcost", gst)
+                SQLCmd.Parameters.AddWithValue("@paymenttype", paymenttypesession.ToString)
+                SQLCmd.Parameters.AddWithValue("@semail", sphonetext.ToString)
+                SQLCmd.Parameters.AddWithValue("@sphone", shippingcountrytext.ToString)
+                SQLCmd.Parameters.AddWithValue("@cemail", cemailtext.ToString)
+                SQLCmd.Parameters.AddWithValue("@cphone", Sendtosessiontext.ToString)
+                SQLCmd.Parameters.AddWithValue("@date", CStr(datetoday))
+                Dim SQLRea As SqlDataReader = SQLCmd.ExecuteReader()
+                SQLRea.Close()
+                SQLConn.Close()
+
+                For s3 = 1 To carttext.Length - 1
+                    Dim temptext As Object
+                    temptext = carttext(s3).split("!")
+                    Dim stockname = temptext(1)
+                    Dim temptext2 As Object
+                    temptext2 = temptext(0).split("#")
+                    Dim itemqty As String = temptext2(1)
+                    Dim temptext4 As Object
+                    temptext4 = temptext2(0).split("@")
+                    Dim stockprice As Decimal
+                    stockprice = temptext4(1)
+                    Dim stockid As String = temptext4(0)
+                    Dim total = Decimal.Parse(stockprice) * Integer.Parse(itemqty)
+
+                    Try
+
+                        SQLConn.Open()
+                        SQLCmd = New SqlCommand("Insert into web_saleshistory (saleid,Date,customer,number,stockid,stockitem,priceper,totalaftergst,paymenttype) VALUES (@saleid,@date,@customer,@number,@stockid,@stockitem,@priceper,@totalaftergst,'PayPal')", SQLConn)
+                        SQLCmd.Parameters.AddWithValue("@saleid", saleidstring.ToString)
+                        SQLCmd.Parameters.AddWithValue("@date", CStr(datetoday))
+                        SQLCmd.Parameters.AddWithValue("@customer", customeridtext.ToString)
+                        SQLCmd.Parameters.AddWithValue("@number", itemqty.ToString)
+                        SQLCmd.Parameters.AddWithValue("@stockid", stockid.ToString)
+                        SQLCmd.Parameters.AddWithValue("@stockitem", stockname.ToString)
+                        SQLCmd.Parameters.AddWithValue("@priceper", stockprice)
+                        SQLCmd.Parameters.AddWithValue("@totalaftergst", total)
+                        Dim SQLRead As SqlDataReader = SQLCmd.ExecuteReader()
+                        SQLRead.Close()
+                        SQLConn.Close()
+                    Catch ex As SqlException
+                    End Try
+
+                    Dim stockprice2 As Decimal = 0.0
+                    Dim stockqty As String = "0"
+                    Dim stocksupplier As String = "N/A"
+                    Dim stocktype As String = "N/A"
+                    Try
+
+                        SQLConn.Open()
+                        SQLCmd = New SqlCommand("Select PriceBeforeGst, Supplier, Type from Inventory where ID = @id", SQLConn)
+                        SQLCmd.Parameters.AddWithValue("@id", stockid)
+                        Dim SQLReadStock As SqlDataReader = SQLCmd.ExecuteReader
+                        While SQLReadStock.Read()
+                            stockprice2 = SQLReadStock.GetDecimal(0) * Integer.Parse(itemqty)
+                            stockqty = SQLReadStock.GetDecimal(0).ToString
+                            stocksupplier = SQLReadStock.GetString(1)
+                            stocktype = SQLReadStock.GetString(2)
+                        End While
+                        SQLConn.Close()
+                    Catch ex As SqlException
+
+                    End Try
+                Next
+            Catch ex As SqlException
+                SQLattempt = Int32.Parse(SQLattempt) + 1
+                Updatesql()
+            End Try
+
+            Response.Redirect("Receipt.aspx")
+        Else
+            Response.Write("<script>alert('ERROR: Your payment has not been processed correctly. Please contact the administrator.')</script>")
+            Response.Redirect("Contact.aspx")
+        End If
+
+    End Sub
+
+
+End Class
