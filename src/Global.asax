@@ -1,0 +1,1 @@
+<%@ Application Codebehind="Global.asax.vb" Inherits="WebApplication3.Global_asax" Language="VB" %>
