@@ -19,6 +19,7 @@
                 <span class="name"><%# Eval("Item") %></span><br />
                 <span class="price"><%# currency %> $<%# Eval("PriceAfterGst") %></span><br />
                 <a href='Product_Info.aspx?productID=<%# Eval("ID") %>' target="_blank">Details</a>
+                <button type="button" class="add" onclick='addToCart(<%# Eval("ID") %>, <%# Eval("PriceAfterGst") %>, <%# HttpUtility.JavaScriptStringEncode(Eval("Item"), True) %>)'>Add to cart</button>
             </td>
         </ItemTemplate>
     </asp:ListView>

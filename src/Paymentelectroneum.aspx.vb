@@ -174,7 +174,7 @@ Public Class PaymentElectroneum
 
         Dim json As String
         Using wClient As New WebClient
-            json = wClient.DownloadString("https://supply.electroneum.com/app-value-v2.json")
+            json = wClient.DownloadString(System.Configuration.ConfigurationManager.AppSettings("ETNSupplyUrl"))
         End Using
 
         ' The rate is cut out of the raw JSON text rather than parsed as JSON. For currency "USD"
@@ -244,7 +244,7 @@ Public Class PaymentElectroneum
             'Formating hashmac into the security string for use with the payload
             stringout = Hashmac(serializedResult)
 
-            chekurl = "https://poll.electroneum.com/vendor/check-payment"
+            chekurl = System.Configuration.ConfigurationManager.AppSettings("ETNPollUrl")
 
             'Creating the posting method 
             Dim myhttpweb As HttpWebRequest

@@ -294,7 +294,7 @@ Module Program
                 Using reader = cmd.ExecuteReader()
                     Do
                         If reader.FieldCount > 0 Then
-                            WriteResult(w, reader, doneToken)
+                            WriteResult(w, reader, conn, doneToken)
                         Else
                             Dim d = Done(doneToken, &H11, Math.Max(reader.RecordsAffected, 0))
                             w.Write(d, 0, d.Length)
@@ -354,16 +354,14 @@ Module Program
         Return c
     End Function
 
-    Sub WriteResult(w As Stream, reader As SqliteDataReader, doneToken As Byte)
+    Sub WriteResult(w As Stream, reader As SqliteDataReader, conn As SqliteConnection, doneToken As Byte)
+        Dim declared = DeclaredTypes(reader, conn)
         Dim rows As New List(Of Object())
-        Dim declared(reader.FieldCount - 1) As String
         While reader.Read()
             Dim row(reader.FieldCount - 1) As Object
             reader.GetValues(row)
-            If rows.Count = 0 Then DeclaredTypes(reader, declared)
             rows.Add(row)
         End While
-        If rows.Count = 0 Then DeclaredTypes(reader, declared)
         Dim columns As New List(Of Column)
         For i = 0 To reader.FieldCount - 1
             Dim index = i
@@ -396,17 +394,21 @@ Module Program
         w.Write(d, 0, d.Length)
     End Sub
 
-    ' The declared column type, or "" for an expression (SQLite then names the value's storage class).
-    Sub DeclaredTypes(reader As SqliteDataReader, declared As String())
-        For i = 0 To declared.Length - 1
-            Try
-                declared(i) = reader.GetDataTypeName(i)
-            Catch ex As Exception
-                declared(i) = ""
-            End Try
-            If {"INTEGER", "REAL", "TEXT", "BLOB"}.Contains(declared(i)) Then declared(i) = ""
+    ' The declared type of each result column that is a table's column, as the table declares it
+    ' (with its length, precision and scale); Nothing for an expression.
+    Function DeclaredTypes(reader As SqliteDataReader, conn As SqliteConnection) As String()
+        Dim declared(reader.FieldCount - 1) As String
+        For Each r As Data.DataRow In reader.GetSchemaTable().Rows
+            If Convert.ToString(r("BaseTableName")) = "" Then Continue For
+            Using cmd = conn.CreateCommand()
+                cmd.CommandText = "SELECT type FROM pragma_table_info(@t) WHERE name = @c"
+                cmd.Parameters.AddWithValue("@t", r("BaseTableName"))
+                cmd.Parameters.AddWithValue("@c", r("BaseColumnName"))
+                declared(CInt(r("ColumnOrdinal"))) = Convert.ToString(cmd.ExecuteScalar())
+            End Using
         Next
-    End Sub
+        Return declared
+    End Function
 
     Sub WriteCell(w As Stream, c As Column, value As Object)
         Dim isNull = value Is DBNull.Value OrElse value Is Nothing
