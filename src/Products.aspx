@@ -10,8 +10,8 @@
         <asp:Button ID="Login" runat="server" Text="Login" OnClick="Login_Click" />
         <asp:Button ID="Next" runat="server" Text="Next" OnClick="Next_Click" />
     </p>
-    <asp:SqlDataSource ID="SqlDataSource1" runat="server" ConnectionString="<%$ ConnectionStrings:EasyPOS %>" SelectCommand="SELECT ID, Item, Description, Supplier, Type, InStock, PriceAfterGst, image FROM Inventory WHERE (ID > 1)" />
-    <asp:ListView ID="ListView1" runat="server" DataSourceID="SqlDataSource1" GroupItemCount="5">
+    <asp:SqlDataSource ID="SqlDataSource1" runat="server" EnableViewState="false" ConnectionString="<%$ ConnectionStrings:EasyPOS %>" SelectCommand="SELECT ID, Item, Description, Supplier, Type, InStock, PriceAfterGst, image FROM Inventory WHERE (ID > 1)" />
+    <asp:ListView ID="ListView1" runat="server" DataSourceID="SqlDataSource1" GroupItemCount="5" EnableViewState="false">
         <LayoutTemplate><table id="inventory"><tr id="groupPlaceholder" runat="server"></tr></table></LayoutTemplate>
         <GroupTemplate><tr><td id="itemPlaceholder" runat="server"></td></tr></GroupTemplate>
         <ItemTemplate>

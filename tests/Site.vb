@@ -17,6 +17,23 @@ Public Class Browser
         Return Take(Client.GetAsync(path).Result)
     End Function
 
+    ' Posts fields to a page as a plain form, as cart.js posts the checkout.
+    Function PostTo(path As String, fields As Dictionary(Of String, String)) As String
+        Return Take(Client.PostAsync(path, New FormUrlEncodedContent(fields)).Result)
+    End Function
+
+    Function SignIn(email As String, password As String) As String
+        [Get]("/Account.aspx")
+        Return Post("Button1", New Dictionary(Of String, String) From {{"username", email}, {"userpass", password}})
+    End Function
+
+    ' A checkout of two red mugs and a blue cap with standard shipping, posted as Checkout.aspx posts it.
+    Function Checkout() As String
+        Return PostTo("/Paymentgateway.aspx", New Dictionary(Of String, String) From {
+            {"itemsincart", "|2@10.00#2!Red mug|4@15.00#1!Blue cap"}, {"costs", "35.00|Standard|10.00|45.00"}, {"price", "45.00"},
+            {"shippinginfo", "Ann Lee|5 Bay St|Perth|WA|Australia|0411 111 111|ann@example.com"}})
+    End Function
+
     ' Posts the current page's form back with its hidden fields, the given fields and a button (by
     ' the end of its name) or an __EVENTTARGET.
     Function Post(button As String, Optional fields As Dictionary(Of String, String) = Nothing, Optional eventTarget As String = Nothing) As String
@@ -38,7 +55,10 @@ Public Class Browser
     ' The full name of the form field whose name ends with "$" + id (or is id).
     Function Field(id As String) As String
         Dim m = Regex.Match(Html, "name=""([^""]*\$" & Regex.Escape(id) & "|" & Regex.Escape(id) & ")""")
-        Return If(m.Success, m.Groups(1).Value, id)
+        If m.Success Then Return m.Groups(1).Value
+        ' A control with no field of its own (a Timer): its unique name from its client id.
+        m = Regex.Match(Html, "id=""([^""]*_" & Regex.Escape(id) & ")""")
+        Return If(m.Success, m.Groups(1).Value.Replace("_", "$"), id)
     End Function
 
     ' The value of the input whose id ends with id.
@@ -68,13 +88,18 @@ Public Module Db
         Return conn
     End Function
 
-    Function Run(sql As String, ParamArray values As Object()) As Object
+    Sub AddCustomer(id As Integer, email As String, password As String)
+        Run("DELETE FROM web_customers WHERE id = @p0", id)
+        Run("INSERT INTO web_customers VALUES (@p0, @p1, @p2, 'hint', 'First' || @p0, 'Last', '1 Road', 'Town', 'ST', 'Land', '555', 'true')", id, email, password)
+    End Sub
+
+    Function Run(sql As String, ParamArray values As Object()) As String
         Using conn = Connect(), cmd = conn.CreateCommand()
             cmd.CommandText = sql
             For i = 0 To values.Length - 1
                 cmd.Parameters.AddWithValue("@p" & i, values(i))
             Next
-            Return cmd.ExecuteScalar()
+            Return Convert.ToString(cmd.ExecuteScalar(), Globalization.CultureInfo.InvariantCulture)
         End Using
     End Function
 End Module
