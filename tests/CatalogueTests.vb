@@ -64,8 +64,9 @@ Public Class CatalogueTests
                             Return CLng(cmd.ExecuteScalar())
                         End Using
                     End Function
-        Dim before = count()
         Dim b As New Browser
+        b.Get("/test.aspx")
+        Dim before = count()
         b.Get("/test.aspx")
         b.Get("/test.aspx")
         Assert.Equal(before + 2, count())
