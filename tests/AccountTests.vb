@@ -43,6 +43,17 @@ Public Class AccountTests
     End Sub
 
     <Fact>
+    Sub NewAccountDuringCheckoutReturnsToThePaymentChoice()
+        Db.Run("DELETE FROM web_customers WHERE email = 'late@example.com'")
+        Dim b As New Browser
+        b.Checkout()
+        b.Post("newaccount")
+        b.Post("create", New Dictionary(Of String, String) From {{"newemail", "late@example.com"}, {"newpassword", "pw"}})
+        Assert.EndsWith("/Paymentgateway.aspx", b.Url)
+        Assert.Equal("Total = $45.00", b.Value("totalbox"))
+    End Sub
+
+    <Fact>
     Sub OrdersListOnlyTheCustomersSalesWithStatusColours()
         Db.AddCustomer(31, "orders@example.com", "pw")
         Db.Run("DELETE FROM web_salesheader WHERE customerid IN (31, 32)")

@@ -18,8 +18,21 @@ Public Class HomeTests
     End Sub
 
     <Fact>
-    Sub ExtensionlessAddressServesThePage()
-        Dim html = New Browser().Get("/Products")
-        Assert.Contains("Red mug", html)
+    Sub GridHasFiveItemsARowOnADesktopAndOneOnAPhone()
+        Dim firstRow = Function(html As String) Regex.Matches(Regex.Match(html, "<table id=""inventory""><tr>(.*?)</tr>", RegexOptions.Singleline).Value, "class=""item""").Count
+        Dim desktop = New Browser().Get("/")
+        Assert.Equal(Math.Min(5, CInt(Db.Run("SELECT count(*) FROM Inventory WHERE ID > 1"))), firstRow(desktop))
+        Assert.Contains("href=""Cart.aspx""", desktop)
+        Dim phone = New Browser(mobile:=True).Get("/")
+        Assert.Equal(1, firstRow(phone))
+        Assert.Contains("href=""Cart_mobile.aspx""", phone)
+    End Sub
+
+    <Fact>
+    Sub StartServesExtensionlessAddressesAndBundles()
+        Dim b As New Browser
+        Assert.Contains("Red mug", b.Get("/Products"))
+        Assert.EndsWith("/Products", b.Url)
+        Assert.Contains("Modernizr", b.Get("/bundles/modernizr"))
     End Sub
 End Class
