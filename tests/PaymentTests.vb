@@ -23,6 +23,7 @@ Public Class PaymentTests
         Assert.Null(b.Value("ETNtotal"))
         Dim padded = saleid.PadLeft(10, "0"c)
         Assert.Equal("Ann Lee|5 Bay St|Perth|WA|Australia|ann@example.com|0411 111 111|Standard|10|35|45|PayPal|Unprocessed", Db.Run("SELECT sendto || '|' || address || '|' || city || '|' || state || '|' || country || '|' || semail || '|' || sphone || '|' || shippingtype || '|' || shippingcost || '|' || cartcost || '|' || totalcost || '|' || paymenttype || '|' || proccessing FROM web_salesheader WHERE saleid = @p0 AND customerid = 40", padded))
+        Assert.Contains(">" & padded & "<", b.Get("/Account_orders.aspx"))
         Assert.Equal("2:Red mug:10:20|1:Blue cap:15:15", Db.Run("SELECT group_concat(number || ':' || stockitem || ':' || priceper || ':' || totalaftergst, '|') FROM web_saleshistory WHERE saleid = @p0", padded))
     End Sub
 
