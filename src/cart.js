@@ -27,7 +27,7 @@ function pictureFor(allitems, id) {
 function showCart(table, allitems, currency) {
     var rows = "<tr><th></th><th>Item</th><th>Quantity</th><th>Price</th><th>Total</th><th></th></tr>";
     cartItems().forEach(function (i) {
-        rows += "<tr class='cartitem'><td><img width='64' height='64' src='data:image/png;base64," + pictureFor(allitems, i.id) + "' /></td>" +
+        rows += "<tr class='cartitem'><td>" + (allitems ? "<img width='64' height='64' src='data:image/png;base64," + pictureFor(allitems, i.id) + "' />" : "") + "</td>" +
             "<td>" + i.name.replace(/</g, "&lt;") + "</td>" +
             "<td><input type='number' min='0' value='" + i.qty + "' onchange='setQuantity(" + i.id + ", this.value); location.reload();' /></td>" +
             "<td>" + currency + " $" + i.price.toFixed(2) + "</td><td>" + currency + " $" + (i.price * i.qty).toFixed(2) + "</td>" +

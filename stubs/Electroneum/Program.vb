@@ -7,7 +7,10 @@
 ' - POST /test/mark-paid?payment_id=ID: only a test calls this, to mark a payment id paid.
 ' Usage: Electroneum <data folder> [port]
 Module Program
-    ReadOnly Rates As New Dictionary(Of String, String) From {{"usd", "0.0020"}, {"aud", "0.0031"}, {"eur", "0.0019"}, {"gbp", "0.0016"}}
+    ReadOnly Rates As New Dictionary(Of String, String) From {{"usd", "0.0020"}, {"aud", "0.0031"}, {"eur", "0.0019"}, {"gbp", "0.0016"},
+        {"nzd", "0.0034"}, {"cad", "0.0027"}, {"jpy", "0.3000"}, {"chf", "0.0018"}, {"cny", "0.0144"}, {"hkd", "0.0156"}, {"sgd", "0.0027"},
+        {"inr", "0.1660"}, {"zar", "0.0370"}, {"sek", "0.0210"}, {"nok", "0.0214"}, {"dkk", "0.0138"}, {"pln", "0.0080"}, {"brl", "0.0100"},
+        {"mxn", "0.0350"}, {"krw", "2.7000"}, {"php", "0.1120"}, {"myr", "0.0092"}, {"thb", "0.0700"}, {"idr", "31.2000"}, {"ngn", "3.0000"}}
     ReadOnly Paid As New HashSet(Of String)
 
     Sub Main(args As String())
