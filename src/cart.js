@@ -25,15 +25,15 @@ function pictureFor(allitems, id) {
 }
 
 function showCart(table, allitems, currency) {
-    var rows = "<tr><th></th><th>Item</th><th>Quantity</th><th>Price</th><th>Total</th><th></th></tr>";
-    cartItems().forEach(function (i) {
+    var items = cartItems(), rows = "<tr><th></th><th>Item</th><th>Quantity</th><th>Price</th><th>Total</th><th></th></tr>";
+    items.forEach(function (i) {
         rows += "<tr class='cartitem'><td>" + (allitems ? "<img width='64' height='64' src='data:image/png;base64," + pictureFor(allitems, i.id) + "' />" : "") + "</td>" +
             "<td>" + i.name.replace(/</g, "&lt;") + "</td>" +
             "<td><input type='number' min='0' value='" + i.qty + "' onchange='setQuantity(" + i.id + ", this.value); location.reload();' /></td>" +
             "<td>" + currency + " $" + i.price.toFixed(2) + "</td><td>" + currency + " $" + (i.price * i.qty).toFixed(2) + "</td>" +
             "<td><button type='button' onclick='setQuantity(" + i.id + ", 0); location.reload();'>Remove</button></td></tr>";
     });
-    rows += "<tr><td colspan='4'>Total</td><td>" + currency + " $" + cartTotal(cartItems()).toFixed(2) + "</td><td></td></tr>";
+    rows += "<tr><td colspan='4'>Total</td><td>" + currency + " $" + cartTotal(items).toFixed(2) + "</td><td></td></tr>";
     table.innerHTML = rows;
 }
 
