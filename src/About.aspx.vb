@@ -35,6 +35,7 @@ Public Class About
             aboutus.InnerHtml = about
         End If
         r.Close()
+        SQLConn.Close()
     End Sub
 
 End Class

@@ -76,7 +76,7 @@ Public Class Account
 
                 statusbox.text = "Success"
 
-                Dim ObjStr As String = ID + "|" + email + "|" + pwd + "|" + passwordhint + "|" + firstname + "|" + lastname + "|" + address + "|" + city + "|" + state + "|" + country + "|" + phone + "|" + over18
+                Dim ObjStr As String = ID + "|" + email + "||" + passwordhint + "|" + firstname + "|" + lastname + "|" + address + "|" + city + "|" + state + "|" + country + "|" + phone + "|" + over18
 
                 HttpContext.Current.Session("user") = ObjStr
 

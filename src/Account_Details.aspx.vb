@@ -16,7 +16,7 @@ Public Class Account_Details
         detailspanel.Visible = user IsNot Nothing
         createpanel.Visible = user Is Nothing
         If user IsNot Nothing Then
-            ' Fields in the order Account.Login writes them; the password (2) and hint (3) are not shown.
+            ' Fields in the order Account.Login writes them; the password (2) is left empty and the hint (3) is not shown.
             Dim fields = user.split("|")
             details.Text = String.Join("<br />", {fields(4) + " " + fields(5), fields(1), fields(6), fields(7), fields(8), fields(9), fields(10)}.Select(Function(f) HttpUtility.HtmlEncode(f)))
         End If
@@ -45,6 +45,7 @@ Public Class Account_Details
         SQLCmd.ExecuteNonQuery()
         SQLConn.Close()
 
+        values(2) = ""
         HttpContext.Current.Session("user") = String.Join("|", values)
         If HttpContext.Current.Session("payment") Then
             Response.Redirect("Paymentgateway.aspx")

@@ -40,6 +40,8 @@ Public Class Contact
             email = r("CompanyEmail")
 
         End While
+        r.Close()
+        SQLConn.Close()
 
     End Sub
 

@@ -105,6 +105,18 @@ Public Class PaymentElectroneum
         SQLDR_Numberplate.Close()
         SQLConn.Close()
 
+        ' Each visit reserves its own saleid, kept over the page's postbacks and timer ticks, so
+        ' buyers paying at the same time never share a sale id or payment id.
+        If IsPostBack Then
+            saleid = ViewState("saleid")
+        Else
+            Application.Lock()
+            saleid = Math.Max(saleid, CLng(Application("saleid")) + 1)
+            Application("saleid") = saleid
+            Application.UnLock()
+            ViewState("saleid") = saleid
+        End If
+
         'Putting saleid in the context to take in the next page
         HttpContext.Current.Session("saleid") = saleid.ToString
 
@@ -256,6 +268,7 @@ Public Class PaymentElectroneum
             myhttpweb.Headers.Add("ETN-SIGNATURE", stringout)
             Dim dataStream As Stream = myhttpweb.GetRequestStream()
             dataStream.Write(byteArray, 0, byteArray.Length)
+            dataStream.Close()
 
             Try
                 Dim vresp As WebResponse = myhttpweb.GetResponse
@@ -294,6 +307,7 @@ Public Class PaymentElectroneum
                 ' Error responses are read with the same layout. Only status 0 counts down here,
                 ' and any other value leaves the countdown unchanged.
                 Dim strerror As String = (New StreamReader(ex.Response.GetResponseStream)).ReadToEnd
+                ex.Response.Close()
                 Dim statuscheck() As String
                 statuscheck = strerror.Split(Chr(32))
                 Dim statusstring As String = statuscheck(1)
@@ -312,8 +326,7 @@ Public Class PaymentElectroneum
 
             ' The countdown has reached zero, so polling stops before leaving the page.
             Timer1.Enabled = False
-            Response.Write("<script>alert('Alert:  Electroneum Payment has time out. \n\nRedirecting to payments screen.')</script>")
-            Response.Redirect("Paymentgateway.aspx")
+            ScriptManager.RegisterStartupScript(Me, Me.GetType(), "Timeout", "alert('Alert:  Electroneum Payment has time out. \n\nRedirecting to payments screen.');window.location='Paymentgateway.aspx';", True)
 
         End If
 
@@ -433,7 +446,7 @@ Public Class PaymentElectroneum
                     Dim totalprice = Decimal.Parse(Price) * Integer.Parse(stockqty)
 
                     ' Errors for a single item are caught here, so they neither stop the other
-                    ' items nor trigger the outer retry.
+                    ' items nor trigger the outer retry; they fail the sale.
                     Try
                         SQLConn.Open()
 
@@ -450,7 +463,9 @@ Public Class PaymentElectroneum
                         SQLConn.Close()
 
                     Catch ex As SqlException
-
+                        SQLConn.Close()
+                        SQLattempt = 5
+                        UpdateSQL()
                     End Try
 
                     Dim cost As Decimal = 0
@@ -479,22 +494,23 @@ Public Class PaymentElectroneum
                         SQLConn.Close()
 
                     Catch ex As SqlException
-
+                        SQLConn.Close()
                     End Try
 
                 Next
 
             Catch ex As SqlException
+                SQLConn.Close()
                 SQLattempt = Integer.Parse(SQLattempt) + 1
                 UpdateSQL()
             End Try
 
-            ' The receipt opens only after the header and item inserts have run.
-            Response.Redirect("Receipt.aspx")
+            ' The receipt opens only when the header and every item insert are stored.
+            If Integer.Parse(SQLattempt) < 5 Then Response.Redirect("Receipt.aspx")
 
         Else
-            Response.Write("<script>alert('ERROR: Your payment has not been processed correctly. Please contact the administrator.')</script>")
-            Response.Redirect("Contact.aspx")
+            ' The script shows the error, then opens the contact page.
+            ScriptManager.RegisterStartupScript(Me, Me.GetType(), "Error", "alert('ERROR: Your payment has not been processed correctly. Please contact the administrator.');window.location='Contact.aspx';", True)
         End If
 
 

@@ -47,6 +47,18 @@ Private companyname As String
         SQLReader2.Close()
         SQLConn.Close()
 
+        ' Each visit reserves its own saleid, kept over the page's postbacks, so buyers paying at the
+        ' same time never share one.
+        If IsPostBack Then
+            saleid = ViewState("saleid")
+        Else
+            Application.Lock()
+            saleid = Math.Max(saleid, CLng(Application("saleid")) + 1)
+            Application("saleid") = saleid
+            Application.UnLock()
+            ViewState("saleid") = saleid
+        End If
+
         HttpContext.Current.Session("saleid") = saleid.ToString
         saleidstring = "0000000000".Substring(0, Math.Max(0, 10 - saleid.ToString.Length)) + saleid.ToString
 
@@ -166,6 +178,10 @@ Private companyname As String
                         SQLRead.Close()
                         SQLConn.Close()
                     Catch ex As SqlException
+                        ' A cart line that is not stored fails the sale; the other lines are still stored.
+                        SQLConn.Close()
+                        SQLattempt = 5
+                        Updatesql()
                     End Try
 
                     Dim stockprice2 As Decimal = 0.0
@@ -186,18 +202,20 @@ Private companyname As String
                         End While
                         SQLConn.Close()
                     Catch ex As SqlException
-
+                        SQLConn.Close()
                     End Try
                 Next
             Catch ex As SqlException
+                SQLConn.Close()
                 SQLattempt = Int32.Parse(SQLattempt) + 1
                 Updatesql()
             End Try
 
-            Response.Redirect("Receipt.aspx")
+            ' The receipt opens only when the header and every cart line are stored.
+            If Int32.Parse(SQLattempt) < 5 Then Response.Redirect("Receipt.aspx")
         Else
-            Response.Write("<script>alert('ERROR: Your payment has not been processed correctly. Please contact the administrator.')</script>")
-            Response.Redirect("Contact.aspx")
+            ' The script shows the error, then opens the contact page.
+            ScriptManager.RegisterStartupScript(Me, Me.GetType(), "Error", "alert('ERROR: Your payment has not been processed correctly. Please contact the administrator.');window.location='Contact.aspx';", True)
         End If
 
     End Sub

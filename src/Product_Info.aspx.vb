@@ -33,15 +33,15 @@ Public Class Product_Info
         'Create email
         sb.Append("mailto:" + System.Uri.EscapeUriString(If(email, String.Empty)))
         sb.Append("?subject=Expression of Interest: " + EscapeMailPart(Item) + " - " + EscapeMailPart(Type))
-        sb.AppendLine("&body=I would like more information regarding:")
+        sb.Append("&body=I would like more information regarding:")
         ' %0A is an encoded line feed in the mailto body.
-        sb.AppendLine("%0A%0A" + EscapeMailPart(Item) + " - " + EscapeMailPart(Type))
-        sb.AppendLine("%0AFrom: " + EscapeMailPart(Supplier))
-        sb.AppendLine("%0AQuoted Price Before Tax: $" + pricebefore.ToString)
-        sb.AppendLine("%0AQuoted Price After Tax: $" + priceafter.ToString)
-        sb.AppendLine("%0A%0AInsert your message here:")
-        'Open email
-        System.Diagnostics.Process.Start(sb.ToString)
+        sb.Append("%0A%0A" + EscapeMailPart(Item) + " - " + EscapeMailPart(Type))
+        sb.Append("%0AFrom: " + EscapeMailPart(Supplier))
+        sb.Append("%0AQuoted Price Before Tax: $" + pricebefore.ToString)
+        sb.Append("%0AQuoted Price After Tax: $" + priceafter.ToString)
+        sb.Append("%0A%0AInsert your message here:")
+        'Open email in the visitor's mail program
+        Response.Redirect(sb.ToString)
     End Sub
 
     ''' <summary>
@@ -64,8 +64,8 @@ Public Class Product_Info
 
         SQLConn.ConnectionString = ConnString
         SQLCmd = New SqlCommand("SELECT * from Inventory where ID = @ID", SQLConn)
-        ' Needs productID in the query string; without it ID is Nothing.
-        SQLCmd.Parameters.AddWithValue("@ID", ID.ToString)
+        ' Without productID in the query string, no item matches.
+        SQLCmd.Parameters.AddWithValue("@ID", Convert.ToString(ID))
         SQLConn.Open()
         Dim Reader = SQLCmd.ExecuteReader
         ' If several rows match, the last one wins. If none match, the text fields stay Nothing

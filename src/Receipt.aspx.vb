@@ -82,8 +82,9 @@ Public Class Receipt
         paymentmethod.Text = paymenttypestring
         carttotal.Text = "$ " & carttotalcost
         grandtotal.Text = "$ " & grandtotalprice
-        ' These removals come after every read above. "success", "user", "saleid" and "ETNcost"
-        ' stay in the session.
+        ' These removals come after every read above. "success" goes with them, so the page is shown
+        ' once per payment; "user", "saleid" and "ETNcost" stay in the session.
+        HttpContext.Current.Session.Remove("success")
         HttpContext.Current.Session.Remove("shippinginfo")
         HttpContext.Current.Session.Remove("itemsincart")
         HttpContext.Current.Session.Remove("costs")

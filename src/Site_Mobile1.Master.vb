@@ -2,8 +2,8 @@ Imports System.Data.SqlClient
 Public Class Site_Mobile1
     Inherits MasterPage
 
-    Public Shared cartnumber
-    Public Shared cartcost
+    Public cartnumber
+    Public cartcost
     Public Shared firsttry
     Private SQLStr As String
     Dim ConnString As String = "Data Source=localhost;Initial Catalog=EasyPOS;Integrated Security=True"
@@ -12,7 +12,7 @@ Public Class Site_Mobile1
     Public companynamestring
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        ' Shared, so every load resets the count and cost for all sessions.
+        ' Each load starts this page's count and cost at zero.
         cartnumber = 0
         cartcost = 0.0
 
@@ -25,6 +25,8 @@ Public Class Site_Mobile1
             companynamestring = sdr("CompanyName")
             companynameheader.Text = companynamestring
         End While
+        sdr.Close()
+        SQLConn.Close()
 
         If System.Web.HttpContext.Current.Session("user") IsNot Nothing Then
             Dim splitter

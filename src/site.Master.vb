@@ -1,8 +1,8 @@
 Imports System.Data.SqlClient
 Public Class SiteMaster
     Inherits MasterPage
-    Public Shared cartnumber
-    Public Shared cartcost
+    Public cartnumber
+    Public cartcost
     Public Shared firsttry
     Private SQLStr As String
     Dim ConnString As String = "Data Source=localhost;Initial Catalog=EasyPOS;Integrated Security=True"
@@ -10,7 +10,7 @@ Public Class SiteMaster
     Dim SQLCmd As New SqlCommand
     Public companynamestring
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        ' Shared, so every load resets the count and cost for all sessions.
+        ' Each load starts this page's count and cost at zero.
         cartnumber = 0
         cartcost = 0.0
 
@@ -23,6 +23,8 @@ Public Class SiteMaster
             companynamestring = sdr("CompanyName")
             companynameheader.Text = companynamestring
         End While
+        sdr.Close()
+        SQLConn.Close()
 
         If System.Web.HttpContext.Current.Session("user") IsNot Nothing Then
             Dim splitter

@@ -17,6 +17,7 @@ Public Class test
         Catch ex As Exception
             labelx.InnerText = ex.Message
         End Try
+        con.Close()
     End Sub
 
 End Class

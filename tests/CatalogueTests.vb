@@ -40,10 +40,13 @@ Public Class CatalogueTests
 
     <Fact>
     Sub ProductInfoShowsTheItemAndItsPicture()
-        Dim html = New Browser().Get("/Product_Info.aspx?productID=3")
+        Dim b As New Browser(redirects:=False)
+        Dim html = b.Get("/Product_Info.aspx?productID=3")
         Assert.Contains(">Garden hose<", html) : Assert.Contains(">Gardenware<", html) : Assert.Contains(">Green hose, 20 m<", html)
         Assert.Contains(">$27.27<", html) : Assert.Contains(">$30.00<", html) : Assert.Contains(">5<", html)
         Assert.Contains("base64,iVBORw0KGgoAAAANSUhEUgAAAAgAAAAICAIAAABLbSncAAAAEUlEQVR4nGOQW2CDFTEMLQkAZLA+gfwfoKUAAAAASUVORK5CYII=", html)
+        ' The email enquiry hands the visitor's browser a mailto: link to the store.
+        Assert.Contains("href=""mailto:sales@example.com?subject=Expression of Interest: Garden%20hose - Garden&body=", b.Post("Button1"))
     End Sub
 
     <Fact>

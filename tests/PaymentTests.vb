@@ -11,8 +11,9 @@ Public Class PaymentTests
     Sub PayPalFinishedStoresTheSaleAndShowsTheReceipt()
         Dim b = Buyer(40)
         b.Post("paypal")
-        Dim saleid = Db.Run("SELECT coalesce(max(CAST(saleid AS INTEGER)), 0) + 1 FROM web_saleshistory").ToString()
-        Assert.Equal("Sale ID = " & saleid, b.Value("saleidbox"))
+        ' The page reserves the next sale id past the stored ones and those other visits hold.
+        Dim saleid = b.Value("saleidbox").Substring("Sale ID = ".Length)
+        Assert.True(CLng(saleid) > CLng(Db.Run("SELECT coalesce(max(CAST(saleid AS INTEGER)), 0) FROM web_saleshistory")))
         Assert.Contains("business=payments%40example.com", b.Html)
         b.Post("finished")
         Assert.EndsWith("/Receipt.aspx", b.Url)
@@ -21,6 +22,9 @@ Public Class PaymentTests
             Assert.Equal(expected(i + 1), b.Value(expected(i)))
         Next
         Assert.Null(b.Value("ETNtotal"))
+        ' The receipt is shown once: opened again, it sends the buyer home.
+        b.Get("/Receipt.aspx")
+        Assert.EndsWith("/Default.aspx", b.Url)
         Dim padded = saleid.PadLeft(10, "0"c)
         Assert.Equal("Ann Lee|5 Bay St|Perth|WA|Australia|ann@example.com|0411 111 111|Standard|10|35|45|PayPal|Unprocessed", Db.Run("SELECT sendto || '|' || address || '|' || city || '|' || state || '|' || country || '|' || semail || '|' || sphone || '|' || shippingtype || '|' || shippingcost || '|' || cartcost || '|' || totalcost || '|' || paymenttype || '|' || proccessing FROM web_salesheader WHERE saleid = @p0 AND customerid = 40", padded))
         Assert.Contains(">" & padded & "<", b.Get("/Account_orders.aspx"))
@@ -60,7 +64,46 @@ Public Class PaymentTests
     Sub ElectroneumTimeoutReturnsToThePaymentChoice()
         Dim b = Buyer(42)
         b.Post("electroneum")
-        b.Post(Nothing, New Dictionary(Of String, String) From {{"Timeout", "Timeout in 0 seconds."}}, "Timer1")
-        Assert.EndsWith("/Paymentgateway.aspx", b.Url)
+        Dim html = b.Post(Nothing, New Dictionary(Of String, String) From {{"Timeout", "Timeout in 0 seconds."}}, "Timer1")
+        Assert.Contains("window.location='Paymentgateway.aspx'", html)
+    End Sub
+
+    Shared Function PaymentId(b As Browser) As String
+        Return Regex.Match(b.Html, "data-etn-vendor=""[^/]*/(\w+)/").Groups(1).Value
+    End Function
+
+    <Fact>
+    Sub BuyersOnThePaymentPagesAtTheSameTimeGetTheirOwnSaleIds()
+        Dim first = Buyer(43), second = Buyer(44)
+        first.Post("paypal") : second.Post("paypal")
+        Assert.NotEqual(first.Value("saleidbox"), second.Value("saleidbox"))
+        first.Post("Back") : second.Post("Back")
+        first.Post("electroneum") : second.Post("electroneum")
+        Assert.NotEqual(PaymentId(first), PaymentId(second))
+    End Sub
+
+    <Fact>
+    Sub ASaleThatCannotBeStoredShowsTheErrorAndNoReceipt()
+        For Each table In {"web_salesheader", "web_saleshistory"}
+            Db.Run("CREATE TRIGGER failsave BEFORE INSERT ON " & table & " BEGIN SELECT RAISE(ABORT, 'disk full'); END")
+            Try
+                Dim b = Buyer(45)
+                b.Post("paypal")
+                b.Post("finished")
+                Assert.EndsWith("/Paymentgateway-proto.aspx", b.Url)
+                Assert.Contains("window.location='Contact.aspx'", b.Html)
+                b.Post("Back")
+                b.Post("electroneum")
+                Using http As New HttpClient
+                    http.PostAsync("http://127.0.0.1:8081/test/mark-paid?payment_id=" & PaymentId(b), Nothing).Wait()
+                End Using
+                b.Post(Nothing, eventTarget:="Timer1")
+                Assert.EndsWith("/Paymentelectroneum.aspx", b.Url)
+                Assert.Contains("window.location='Contact.aspx'", b.Html)
+            Finally
+                Db.Run("DROP TRIGGER failsave")
+                Db.Run("DELETE FROM web_salesheader WHERE customerid = 45")
+            End Try
+        Next
     End Sub
 End Class

@@ -8,8 +8,8 @@ Public Class Browser
     Public Html As String
     Public Url As String
 
-    Sub New(Optional mobile As Boolean = False)
-        Client = New HttpClient(New HttpClientHandler With {.CookieContainer = Cookies}) With {.BaseAddress = New Uri("http://127.0.0.1:8080/")}
+    Sub New(Optional mobile As Boolean = False, Optional redirects As Boolean = True)
+        Client = New HttpClient(New HttpClientHandler With {.CookieContainer = Cookies, .AllowAutoRedirect = redirects}) With {.BaseAddress = New Uri("http://127.0.0.1:8080/")}
         Client.DefaultRequestHeaders.UserAgent.ParseAdd(If(mobile, "Mozilla/5.0 (iPhone; CPU iPhone OS 16_0 like Mac OS X) AppleWebKit/605.1.15 Mobile/15E148", "Mozilla/5.0 (X11; Linux x86_64) Chrome/120.0"))
     End Sub
 
