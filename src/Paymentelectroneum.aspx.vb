@@ -105,21 +105,6 @@ Public Class PaymentElectroneum
         SQLDR_Numberplate.Close()
         SQLConn.Close()
 
-        ' Each visit reserves its own saleid, kept over the page's postbacks and timer ticks, so
-        ' buyers paying at the same time never share a sale id or payment id.
-        If IsPostBack Then
-            saleid = ViewState("saleid")
-        Else
-            Application.Lock()
-            saleid = Math.Max(saleid, CLng(Application("saleid")) + 1)
-            Application("saleid") = saleid
-            Application.UnLock()
-            ViewState("saleid") = saleid
-        End If
-
-        'Putting saleid in the context to take in the next page
-        HttpContext.Current.Session("saleid") = saleid.ToString
-
         'Taking the name of company to shorten and embed into an ID
         Dim name As String
         Dim HexRepresentation As String
@@ -140,6 +125,24 @@ Public Class PaymentElectroneum
         If HexRepresentation.Length < 5 Then
             HexRepresentation = HexRepresentation.PadRight(5, "0"c)
         End If
+
+        ' Each visit reserves its own sale id, kept over the page's postbacks and timer ticks. An id
+        ' that another visit to either payment page holds is passed over, so buyers paying at the
+        ' same time never share a sale id or payment id.
+        If IsPostBack Then
+            saleid = ViewState("saleid")
+        Else
+            Application.Lock()
+            Do While Application("saleid " + HexRepresentation.ToLower + saleid.ToString("D5")) IsNot Nothing
+                saleid += 1
+            Loop
+            Application("saleid " + HexRepresentation.ToLower + saleid.ToString("D5")) = True
+            Application.UnLock()
+            ViewState("saleid") = saleid
+        End If
+
+        'Putting saleid in the context to take in the next page
+        HttpContext.Current.Session("saleid") = saleid.ToString
 
         ' The prefix is followed by saleid left-padded with zeros to 5 digits. With prefix "abcde"
         ' and saleid 42 this gives "abcde00042". Math.Max keeps the Substring length from going
@@ -305,7 +308,8 @@ Public Class PaymentElectroneum
             Catch ex As WebException
 
                 ' Error responses are read with the same layout. Only status 0 counts down here,
-                ' and any other value leaves the countdown unchanged.
+                ' and any other value, or no response at all, leaves the countdown unchanged.
+                If ex.Response Is Nothing Then Return False
                 Dim strerror As String = (New StreamReader(ex.Response.GetResponseStream)).ReadToEnd
                 ex.Response.Close()
                 Dim statuscheck() As String

@@ -47,14 +47,17 @@ Private companyname As String
         SQLReader2.Close()
         SQLConn.Close()
 
-        ' Each visit reserves its own saleid, kept over the page's postbacks, so buyers paying at the
-        ' same time never share one.
+        ' Each visit reserves its own sale id, kept over the page's postbacks. An id that another
+        ' visit to either payment page holds is passed over, so buyers paying at the same time never
+        ' share one.
         If IsPostBack Then
             saleid = ViewState("saleid")
         Else
             Application.Lock()
-            saleid = Math.Max(saleid, CLng(Application("saleid")) + 1)
-            Application("saleid") = saleid
+            Do While Application("saleid " + saleid.ToString("D10")) IsNot Nothing
+                saleid += 1
+            Loop
+            Application("saleid " + saleid.ToString("D10")) = True
             Application.UnLock()
             ViewState("saleid") = saleid
         End If

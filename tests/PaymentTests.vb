@@ -74,12 +74,21 @@ Public Class PaymentTests
 
     <Fact>
     Sub BuyersOnThePaymentPagesAtTheSameTimeGetTheirOwnSaleIds()
-        Dim first = Buyer(43), second = Buyer(44)
-        first.Post("paypal") : second.Post("paypal")
-        Assert.NotEqual(first.Value("saleidbox"), second.Value("saleidbox"))
-        first.Post("Back") : second.Post("Back")
-        first.Post("electroneum") : second.Post("electroneum")
-        Assert.NotEqual(PaymentId(first), PaymentId(second))
+        ' The last stored sale was paid with Electroneum.
+        Db.Run("INSERT INTO web_saleshistory VALUES ('4861700050', 'x', 43, 1, 2, 'Red mug', 10, 10, 'Electroneum')")
+        Try
+            Dim first = Buyer(43), second = Buyer(44)
+            first.Post("paypal") : second.Post("paypal")
+            Assert.NotEqual(first.Value("saleidbox"), second.Value("saleidbox"))
+            ' One buyer pays with PayPal while the other pays with Electroneum.
+            second.Post("Back") : second.Post("electroneum")
+            Assert.NotEqual(CLng(first.Value("saleidbox").Substring("Sale ID = ".Length)).ToString("D10"), PaymentId(second))
+            Assert.Equal(10, PaymentId(second).Length)
+            first.Post("Back") : first.Post("electroneum")
+            Assert.NotEqual(PaymentId(first), PaymentId(second))
+        Finally
+            Db.Run("DELETE FROM web_saleshistory WHERE customer = 43")
+        End Try
     End Sub
 
     <Fact>
