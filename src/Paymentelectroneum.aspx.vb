@@ -4,7 +4,6 @@ Imports System.Net 'concerning web requests
 Imports System.Security.Cryptography 'security purposes for hash MAC
 Imports System.Text 'Allows encoding and decoding of strings with varrying byte sizes
 Imports System.Web
-Imports System.Web.Script.Serialization 'conversion of class to json
 Imports Newtonsoft.Json
 
 Public Class PaymentElectroneum
@@ -50,7 +49,7 @@ Public Class PaymentElectroneum
     Public status As Object
     Public counter As Integer
     Public newcount As Object
-    Dim SQLattempt As Object
+    Dim SQLattempt As Integer
     Dim etntotalstringforsql As String
     Public companyname As String
 
@@ -66,35 +65,35 @@ Public Class PaymentElectroneum
         End If
 
         SQLattempt = 0
-        Dim CartReader As SqlDataReader
+        Dim SettingsReader As SqlDataReader
         Me.Page.DataBind()
         SQLConn.ConnectionString = ConnString
         SQLCmd = New SqlCommand("SELECT  currency, etnwallett, etnqrcode, etnsecret, CompanyName from settings", SQLConn)
         SQLConn.Open()
-        CartReader = SQLCmd.ExecuteReader
+        SettingsReader = SQLCmd.ExecuteReader
         ' If settings holds several rows, the last one wins. With no rows, the fields stay
         ' Nothing.
-        While CartReader.Read
-            Me.currency = CartReader.GetString(0)
-            Me.etnwallett = CartReader.GetString(1)
-            Me.etnsecret = CartReader.GetString(3)
-            Me.companyname = CartReader.GetString(4)
+        While SettingsReader.Read
+            Me.currency = SettingsReader.GetString(0)
+            Me.etnwallett = SettingsReader.GetString(1)
+            Me.etnsecret = SettingsReader.GetString(3)
+            Me.companyname = SettingsReader.GetString(4)
 
         End While
-        CartReader.Close()
+        SettingsReader.Close()
         SQLConn.Close()
 
         'Get the last saleid in SQL and increment by 1 (Includes if to add for first time users)
         saleid = 1
         SQLConn.Open()
         SQLCmd = New SqlCommand("SELECT max(saleid) from web_saleshistory", SQLConn)
-        Dim SQLDR_Numberplate As SqlDataReader = SQLCmd.ExecuteReader
-        While SQLDR_Numberplate.Read
+        Dim SaleidReader As SqlDataReader = SQLCmd.ExecuteReader
+        While SaleidReader.Read
             ' MAX returns NULL on an empty table, so the first sale gets id 1.
-            If SQLDR_Numberplate.IsDBNull(0) Then
+            If SaleidReader.IsDBNull(0) Then
                 saleid = 1
             Else
-                Dim prev As String = SQLDR_Numberplate.GetString(0).ToString
+                Dim prev As String = SaleidReader.GetString(0)
                 ' Sale ids are stored as a 5-character prefix plus a 5-digit number, so the last
                 ' five characters hold the sequence number. For example, "abcde00042" gives
                 ' "00042", and the next saleid is 43.
@@ -102,14 +101,12 @@ Public Class PaymentElectroneum
                 saleid = Integer.Parse(out) + 1
             End If
         End While
-        SQLDR_Numberplate.Close()
+        SaleidReader.Close()
         SQLConn.Close()
 
         'Taking the name of company to shorten and embed into an ID
-        Dim name As String
         Dim HexRepresentation As String
 
-        name = companyname
         HexRepresentation = ""
 
         ' Each character becomes its character code in uppercase hex without padding, so a code
@@ -173,11 +170,11 @@ Public Class PaymentElectroneum
 
             Dim paymentstring As String
 
-            paymentstring = (etnwallett + "/" + saleidstring + "/").ToString
+            paymentstring = etnwallett + "/" + saleidstring + "/"
 
             ' The QR payload is wallet/saleidstring/amount, where the amount is the rounded cost
             ' before the transfer fee.
-            qrgenerator = (paymentstring & Decimal.Parse(System.Math.Round(ETNCOSTBEFORETX, 2, MidpointRounding.AwayFromZero)))
+            qrgenerator = (paymentstring & System.Math.Round(ETNCOSTBEFORETX, 2, MidpointRounding.AwayFromZero))
 
             etnqrcode.Attributes.Add("data-etn-vendor", qrgenerator)
 
@@ -201,7 +198,7 @@ Public Class PaymentElectroneum
         EXCHANGEPRICE = Decimal.Parse(exchangerate(0))
 
         'Cost to cover transfer fee
-        ETNTXFEE = Integer.Parse(5)
+        ETNTXFEE = 5
 
         'Getting the number of etn for priceofproduct
         ETNCOSTBEFORETX = Decimal.Parse(pricestring) / EXCHANGEPRICE
@@ -241,34 +238,30 @@ Public Class PaymentElectroneum
                 counter = 300
             End If
 
-            Dim chekurl As String
-            Dim material_post As [Boolean] = False
-            Dim shipment_post As [Boolean] = False
+            Dim pollurl As String
 
             Dim item As New payload
             item.payment_id = saleidstring
             item.vendor_address = etnwallett
 
-            Dim stringout As String = ""
-            Dim js As New JavaScriptSerializer()
-            Dim Serilizedelements As String = js.Serialize(item)
+            Dim signature As String = ""
 
             'Serializing class into a string format to be posted
             serializedResult = JsonConvert.SerializeObject(item)
 
             'Formating hashmac into the security string for use with the payload
-            stringout = Hashmac(serializedResult)
+            signature = Hashmac(serializedResult)
 
-            chekurl = System.Configuration.ConfigurationManager.AppSettings("ETNPollUrl")
+            pollurl = System.Configuration.ConfigurationManager.AppSettings("ETNPollUrl")
 
             'Creating the posting method 
             Dim myhttpweb As HttpWebRequest
-            myhttpweb = HttpWebRequest.Create(chekurl)
+            myhttpweb = HttpWebRequest.Create(pollurl)
             myhttpweb.Method = "POST"
             myhttpweb.ContentType = "application/json"
             Dim byteArray As Byte() = Encoding.UTF8.GetBytes(serializedResult)
             myhttpweb.ContentLength = byteArray.Length
-            myhttpweb.Headers.Add("ETN-SIGNATURE", stringout)
+            myhttpweb.Headers.Add("ETN-SIGNATURE", signature)
             Dim dataStream As Stream = myhttpweb.GetRequestStream()
             dataStream.Write(byteArray, 0, byteArray.Length)
             dataStream.Close()
@@ -277,7 +270,7 @@ Public Class PaymentElectroneum
                 Dim vresp As WebResponse = myhttpweb.GetResponse
                 Dim responsestream As Stream = vresp.GetResponseStream
                 Dim sr As StreamReader = New StreamReader(responsestream)
-                Dim strresult As String = sr.ReadToEnd.ToString()
+                Dim strresult As String = sr.ReadToEnd
                 sr.Close()
 
                 'Splitting the resulting json at the status boundary
@@ -341,11 +334,11 @@ Public Class PaymentElectroneum
     Public Function Hashmac(ClearString As String) As String
 
         Dim myenc As New ASCIIEncoding
-        Dim clearbyte() As Byte = myenc.GetBytes(etnsecret)
-        Dim encryptor As New HMACSHA256(clearbyte)
-        Dim clearvalue() As Byte = myenc.GetBytes(ClearString)
-        Dim encryptedval As Byte() = encryptor.ComputeHash(clearvalue)
-        Return ByteToString(encryptedval)
+        Dim keybytes() As Byte = myenc.GetBytes(etnsecret)
+        Dim hmac As New HMACSHA256(keybytes)
+        Dim messagebytes() As Byte = myenc.GetBytes(ClearString)
+        Dim hashbytes As Byte() = hmac.ComputeHash(messagebytes)
+        Return ByteToString(hashbytes)
 
     End Function
 
@@ -354,13 +347,13 @@ Public Class PaymentElectroneum
     ''' </summary>
     Shared Function ByteToString(buff() As Byte) As String
 
-        Dim sbinary As String = ""
+        Dim hexstring As String = ""
         For i As Integer = 0 To buff.Length - 1
             '// hex format
-            sbinary += buff(i).ToString("X2")
+            hexstring += buff(i).ToString("X2")
 
         Next
-        Return (sbinary)
+        Return (hexstring)
 
     End Function
 
@@ -369,37 +362,37 @@ Public Class PaymentElectroneum
         ' A SqlException in the header stage makes UpdateSQL call itself again. This allows up to
         ' 5 attempts (SQLattempt 0 to 4) before sending the user to the contact page. SQLattempt
         ' is reset to 0 on every Page_Load.
-        If Integer.Parse(SQLattempt) < 5 Then
+        If SQLattempt < 5 Then
 
             'Updating saleheader database table web_salesheader
 
             'Getting user info for database insertion
             Dim usersplit = HttpContext.Current.Session("user").split("|")
-            Dim searchid = usersplit(0)
-            Dim customeradd = usersplit(4) + " " + usersplit(5)
+            Dim customerid = usersplit(0)
+            Dim customername = usersplit(4) + " " + usersplit(5)
             Dim customerphone = usersplit(10)
             Dim customeremail = usersplit(1)
 
             'getting shipping info for database insertion
             Dim shippingsplit = HttpContext.Current.Session("shippinginfo").split("|")
-            Dim customerid = shippingsplit(0)
-            Dim customername = shippingsplit(1)
-            Dim address = shippingsplit(2)
-            Dim city = shippingsplit(3)
-            Dim state = shippingsplit(4)
-            Dim postcode = shippingsplit(5)
-            Dim country = shippingsplit(6)
+            Dim shipname = shippingsplit(0)
+            Dim shipaddress = shippingsplit(1)
+            Dim shipcity = shippingsplit(2)
+            Dim shipstate = shippingsplit(3)
+            Dim shipcountry = shippingsplit(4)
+            Dim shipphone = shippingsplit(5)
+            Dim shipemail = shippingsplit(6)
 
-            'Taking the itemids of bought items
-            Dim itemids As Array
-            itemids = HttpContext.Current.Session("itemsincart").split("|")
+            'Taking the items bought
+            Dim cartitems As Array
+            cartitems = HttpContext.Current.Session("itemsincart").split("|")
 
             'Taking the cost of items bought and the shipping costs and putting into appropriate variables
             Dim SQLcosts As Object
             SQLcosts = HttpContext.Current.Session("costs").split("|")
-            Dim shippingtype As Decimal = Decimal.Parse(SQLcosts(0))
-            Dim shippingcost As String = SQLcosts(1)
-            Dim cartcost As Decimal = Decimal.Parse(SQLcosts(2))
+            Dim cartcost As Decimal = Decimal.Parse(SQLcosts(0))
+            Dim shippingtype As String = SQLcosts(1)
+            Dim shippingcost As Decimal = Decimal.Parse(SQLcosts(2))
             Dim totalcost As Decimal = Decimal.Parse(SQLcosts(3))
 
             'Taking the type of payment
@@ -414,40 +407,40 @@ Public Class PaymentElectroneum
                 SQLConn.Open()
 
                 SQLCmd = New SqlCommand("Insert into web_salesheader (saleid,customerid,customername,address,city,state,country,sendto,shippingtype,shippingcost,cartcost,totalcost,paymenttype,proccessing,semail,sphone,cemail,cphone,etntotal,date) VALUES (@saleid,@customerid,@customername,@address,@city,@state,@country,@sendto,@shippingtype,@shippingcost,@cartcost,@totalcost,@paymenttype,'Unprocessed',@semail,@sphone,@cemail,@cphone,@etntotal,@date)", SQLConn)
-                SQLCmd.Parameters.AddWithValue("@saleid", saleidstring.ToString)
-                SQLCmd.Parameters.AddWithValue("@customerid", searchid.ToString)
-                SQLCmd.Parameters.AddWithValue("@customername", customeradd)
-                SQLCmd.Parameters.AddWithValue("@address", customername.ToString)
-                SQLCmd.Parameters.AddWithValue("@city", address.ToString)
-                SQLCmd.Parameters.AddWithValue("@state", city.ToString)
-                SQLCmd.Parameters.AddWithValue("@country", state)
-                SQLCmd.Parameters.AddWithValue("@sendto", customerid.ToString)
-                SQLCmd.Parameters.AddWithValue("@shippingtype", shippingcost.ToString)
-                SQLCmd.Parameters.AddWithValue("@shippingcost", cartcost)
-                SQLCmd.Parameters.AddWithValue("@cartcost", shippingtype)
+                SQLCmd.Parameters.AddWithValue("@saleid", saleidstring)
+                SQLCmd.Parameters.AddWithValue("@customerid", customerid.ToString)
+                SQLCmd.Parameters.AddWithValue("@customername", customername)
+                SQLCmd.Parameters.AddWithValue("@address", shipaddress.ToString)
+                SQLCmd.Parameters.AddWithValue("@city", shipcity.ToString)
+                SQLCmd.Parameters.AddWithValue("@state", shipstate.ToString)
+                SQLCmd.Parameters.AddWithValue("@country", shipcountry)
+                SQLCmd.Parameters.AddWithValue("@sendto", shipname.ToString)
+                SQLCmd.Parameters.AddWithValue("@shippingtype", shippingtype)
+                SQLCmd.Parameters.AddWithValue("@shippingcost", shippingcost)
+                SQLCmd.Parameters.AddWithValue("@cartcost", cartcost)
                 SQLCmd.Parameters.AddWithValue("@totalcost", totalcost)
                 SQLCmd.Parameters.AddWithValue("@paymenttype", paymenttype.ToString)
-                SQLCmd.Parameters.AddWithValue("@semail", country.ToString)
-                SQLCmd.Parameters.AddWithValue("@sphone", postcode.ToString)
+                SQLCmd.Parameters.AddWithValue("@semail", shipemail.ToString)
+                SQLCmd.Parameters.AddWithValue("@sphone", shipphone.ToString)
                 SQLCmd.Parameters.AddWithValue("@cemail", customeremail.ToString)
                 SQLCmd.Parameters.AddWithValue("@cphone", customerphone.ToString)
                 SQLCmd.Parameters.AddWithValue("@etntotal", Decimal.Parse(etntotalstringforsql))
                 SQLCmd.Parameters.AddWithValue("@date", CStr(currenttime))
-                Dim SQLDR_Numberplate As SqlDataReader = SQLCmd.ExecuteReader
-                SQLDR_Numberplate.Close()
+                Dim HeaderReader As SqlDataReader = SQLCmd.ExecuteReader
+                HeaderReader.Close()
                 SQLConn.Close()
 
                 'Begin putting individual products into the web_saleshistory database table
-                For i As Integer = 1 To itemids.Length - 1
+                For i As Integer = 1 To cartitems.Length - 1
 
-                    Dim itemparts = itemids(i).split("!")
-                    Dim qty = itemparts(1)
-                    Dim ided = itemparts(0).split("#")
-                    Dim stockqty As String = ided(1)
-                    Dim ide = ided(0).split("@")
-                    Dim Price As Decimal = ide(1)
-                    Dim stockid As String = ide(0)
-                    Dim totalprice = Decimal.Parse(Price) * Integer.Parse(stockqty)
+                    Dim itemparts = cartitems(i).split("!")
+                    Dim stockitem = itemparts(1)
+                    Dim qtyparts = itemparts(0).split("#")
+                    Dim stockqty As String = qtyparts(1)
+                    Dim priceparts = qtyparts(0).split("@")
+                    Dim Price As Decimal = priceparts(1)
+                    Dim stockid As String = priceparts(0)
+                    Dim totalprice = Price * Integer.Parse(stockqty)
 
                     ' Errors for a single item are caught here, so they neither stop the other
                     ' items nor trigger the outer retry; they fail the sale.
@@ -455,15 +448,15 @@ Public Class PaymentElectroneum
                         SQLConn.Open()
 
                         SQLCmd = New SqlCommand("Insert into web_saleshistory (saleid,Date,customer,number,stockid,stockitem,priceper,totalaftergst,paymenttype) VALUES (@saleid,@date,@customer,@number,@stockid,@stockitem,@priceper,@totalaftergst,'Electroneum')", SQLConn)
-                        SQLCmd.Parameters.AddWithValue("@saleid", saleidstring.ToString)
+                        SQLCmd.Parameters.AddWithValue("@saleid", saleidstring)
                         SQLCmd.Parameters.AddWithValue("@date", CStr(currenttime))
-                        SQLCmd.Parameters.AddWithValue("@customer", searchid.ToString)
-                        SQLCmd.Parameters.AddWithValue("@number", stockqty.ToString)
-                        SQLCmd.Parameters.AddWithValue("@stockid", stockid.ToString)
-                        SQLCmd.Parameters.AddWithValue("@stockitem", qty.ToString)
+                        SQLCmd.Parameters.AddWithValue("@customer", customerid.ToString)
+                        SQLCmd.Parameters.AddWithValue("@number", stockqty)
+                        SQLCmd.Parameters.AddWithValue("@stockid", stockid)
+                        SQLCmd.Parameters.AddWithValue("@stockitem", stockitem.ToString)
                         SQLCmd.Parameters.AddWithValue("@priceper", Price)
                         SQLCmd.Parameters.AddWithValue("@totalaftergst", totalprice)
-                        Dim SQLDR_Numberplate2 As SqlDataReader = SQLCmd.ExecuteReader
+                        Dim ItemReader As SqlDataReader = SQLCmd.ExecuteReader
                         SQLConn.Close()
 
                     Catch ex As SqlException
@@ -473,7 +466,7 @@ Public Class PaymentElectroneum
                     End Try
 
                     Dim cost As Decimal = 0
-                    Dim costpopulate As String = "0"
+                    Dim costper As String = "0"
                     Dim supplier As String = "N/A"
                     Dim type As String = "N/A"
 
@@ -489,7 +482,7 @@ Public Class PaymentElectroneum
                             ' The cost is the unit price before GST times stockqty. It stays 0
                             ' when the stock id has no Inventory row.
                             cost = csqlreader.GetDecimal(0) * Integer.Parse(stockqty)
-                            costpopulate = csqlreader.GetDecimal(0).ToString
+                            costper = csqlreader.GetDecimal(0).ToString
                             supplier = csqlreader.GetString(1)
                             type = csqlreader.GetString(2)
 
@@ -505,12 +498,12 @@ Public Class PaymentElectroneum
 
             Catch ex As SqlException
                 SQLConn.Close()
-                SQLattempt = Integer.Parse(SQLattempt) + 1
+                SQLattempt = SQLattempt + 1
                 UpdateSQL()
             End Try
 
             ' The receipt opens only when the header and every item insert are stored.
-            If Integer.Parse(SQLattempt) < 5 Then Response.Redirect("Receipt.aspx")
+            If SQLattempt < 5 Then Response.Redirect("Receipt.aspx")
 
         Else
             ' The script shows the error, then opens the contact page.
