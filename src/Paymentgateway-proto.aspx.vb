@@ -8,7 +8,7 @@ Public Class PaymentCreditCard
     Dim ConnString As String = "Data Source=localhost;Initial Catalog=EasyPOS;Integrated Security=True"
     Dim SQLConn As New SqlConnection
     Dim SQLCmd As New SqlCommand
-    Dim SQLattempt As Object = 0
+    Dim SQLattempt As Integer = 0
     Public saleid As Long
     Public saleidstring As String
     Public userstring As String
@@ -25,9 +25,9 @@ Private companyname As String
         SQLConn.Open()
         Dim SQLReader As SqlDataReader = SQLCmd.ExecuteReader()
         While SQLReader.Read()
-            currency = (SQLReader.GetString(0))
-            paypalid = (SQLReader.GetString(1))
-            companyname = (SQLReader.GetString(2))
+            currency = SQLReader.GetString(0)
+            paypalid = SQLReader.GetString(1)
+            companyname = SQLReader.GetString(2)
         End While
         SQLReader.Close()
         SQLConn.Close()
@@ -86,7 +86,7 @@ Private companyname As String
 
         Dim customeridtext = customerdetails(0)
         Dim customernametext = customerdetails(4) + " " + customerdetails(5)
-        Dim Sendtosessiontext = customerdetails(10)
+        Dim customerphonetext = customerdetails(10)
 
         Dim cemailtext As Object
         cemailtext = customerdetails(1)
@@ -94,13 +94,13 @@ Private companyname As String
         Dim shippingdetails = HttpContext.Current.Session("shippinginfo").split("|")
 
 
-        Dim shippingtypetext = shippingdetails(0)
-        Dim semailtext = shippingdetails(1)
-        Dim shippingaddresstext = shippingdetails(2)
-        Dim shippingcitytext = shippingdetails(3)
-        Dim shippingstatetext = shippingdetails(4)
-        Dim shippingcountrytext = shippingdetails(5)
-        Dim sphonetext = shippingdetails(6)
+        Dim shippingnametext = shippingdetails(0)
+        Dim shippingaddresstext = shippingdetails(1)
+        Dim shippingcitytext = shippingdetails(2)
+        Dim shippingstatetext = shippingdetails(3)
+        Dim shippingcountrytext = shippingdetails(4)
+        Dim sphonetext = shippingdetails(5)
+        Dim semailtext = shippingdetails(6)
 
 
         Dim carttext As Array
@@ -110,70 +110,70 @@ Private companyname As String
         Dim cartcost As Decimal
         cartcost = Decimal.Parse(costdetails(0))
 
-        Dim paymenttypetext As String
-        paymenttypetext = costdetails(1)
+        Dim shippingtypetext As String
+        shippingtypetext = costdetails(1)
 
         Dim shippingcost As Decimal
         shippingcost = Decimal.Parse(costdetails(2))
 
-        Dim gst As Decimal
-        gst = Decimal.Parse(costdetails(3))
+        Dim totalcost As Decimal
+        totalcost = Decimal.Parse(costdetails(3))
 
         Dim paymenttypesession As Object
         paymenttypesession = HttpContext.Current.Session("paymenttype")
 
         ' Now get a connection to the database
-        If Int32.Parse(SQLattempt) < 5 Then
+        If SQLattempt < 5 Then
 
             Try
                 Dim datetoday = DateTime.Now
                 SQLConn.Open()
                 SQLCmd = New SqlCommand("Insert into web_salesheader (saleid,customerid,customername,address,city,state,country,sendto,shippingtype,shippingcost,cartcost,totalcost,paymenttype,proccessing,semail,sphone,cemail,cphone,etntotal,date) VALUES (@saleid,@customerid,@customername,@address,@city,@state,@country,@sendto,@shippingtype,@shippingcost,@cartcost,@totalcost,@paymenttype,'Unprocessed',@semail,@sphone,@cemail,@cphone,0,@date)", SQLConn)
-                SQLCmd.Parameters.AddWithValue("@saleid", saleidstring.ToString)
+                SQLCmd.Parameters.AddWithValue("@saleid", saleidstring)
                 SQLCmd.Parameters.AddWithValue("@customerid", customeridtext.ToString)
                 SQLCmd.Parameters.AddWithValue("@customername", customernametext)
-                SQLCmd.Parameters.AddWithValue("@address", semailtext.ToString)
-                SQLCmd.Parameters.AddWithValue("@city", shippingaddresstext.ToString)
-                SQLCmd.Parameters.AddWithValue("@state", shippingcitytext.ToString)
-                SQLCmd.Parameters.AddWithValue("@country", shippingstatetext)
-                SQLCmd.Parameters.AddWithValue("@sendto", shippingtypetext.ToString)
-                SQLCmd.Parameters.AddWithValue("@shippingtype", paymenttypetext.ToString)
+                SQLCmd.Parameters.AddWithValue("@address", shippingaddresstext.ToString)
+                SQLCmd.Parameters.AddWithValue("@city", shippingcitytext.ToString)
+                SQLCmd.Parameters.AddWithValue("@state", shippingstatetext.ToString)
+                SQLCmd.Parameters.AddWithValue("@country", shippingcountrytext)
+                SQLCmd.Parameters.AddWithValue("@sendto", shippingnametext.ToString)
+                SQLCmd.Parameters.AddWithValue("@shippingtype", shippingtypetext)
                 SQLCmd.Parameters.AddWithValue("@shippingcost", shippingcost)
                 SQLCmd.Parameters.AddWithValue("@cartcost", cartcost)
-                SQLCmd.Parameters.AddWithValue("@totalcost", gst)
+                SQLCmd.Parameters.AddWithValue("@totalcost", totalcost)
                 SQLCmd.Parameters.AddWithValue("@paymenttype", paymenttypesession.ToString)
-                SQLCmd.Parameters.AddWithValue("@semail", sphonetext.ToString)
-                SQLCmd.Parameters.AddWithValue("@sphone", shippingcountrytext.ToString)
+                SQLCmd.Parameters.AddWithValue("@semail", semailtext.ToString)
+                SQLCmd.Parameters.AddWithValue("@sphone", sphonetext.ToString)
                 SQLCmd.Parameters.AddWithValue("@cemail", cemailtext.ToString)
-                SQLCmd.Parameters.AddWithValue("@cphone", Sendtosessiontext.ToString)
+                SQLCmd.Parameters.AddWithValue("@cphone", customerphonetext.ToString)
                 SQLCmd.Parameters.AddWithValue("@date", CStr(datetoday))
                 Dim SQLRea As SqlDataReader = SQLCmd.ExecuteReader()
                 SQLRea.Close()
                 SQLConn.Close()
 
-                For s3 = 1 To carttext.Length - 1
-                    Dim temptext As Object
-                    temptext = carttext(s3).split("!")
-                    Dim stockname = temptext(1)
-                    Dim temptext2 As Object
-                    temptext2 = temptext(0).split("#")
-                    Dim itemqty As String = temptext2(1)
-                    Dim temptext4 As Object
-                    temptext4 = temptext2(0).split("@")
+                For i = 1 To carttext.Length - 1
+                    Dim itemparts As Object
+                    itemparts = carttext(i).split("!")
+                    Dim stockname = itemparts(1)
+                    Dim qtyparts As Object
+                    qtyparts = itemparts(0).split("#")
+                    Dim itemqty As String = qtyparts(1)
+                    Dim priceparts As Object
+                    priceparts = qtyparts(0).split("@")
                     Dim stockprice As Decimal
-                    stockprice = temptext4(1)
-                    Dim stockid As String = temptext4(0)
-                    Dim total = Decimal.Parse(stockprice) * Integer.Parse(itemqty)
+                    stockprice = priceparts(1)
+                    Dim stockid As String = priceparts(0)
+                    Dim total = stockprice * Integer.Parse(itemqty)
 
                     Try
 
                         SQLConn.Open()
                         SQLCmd = New SqlCommand("Insert into web_saleshistory (saleid,Date,customer,number,stockid,stockitem,priceper,totalaftergst,paymenttype) VALUES (@saleid,@date,@customer,@number,@stockid,@stockitem,@priceper,@totalaftergst,'PayPal')", SQLConn)
-                        SQLCmd.Parameters.AddWithValue("@saleid", saleidstring.ToString)
+                        SQLCmd.Parameters.AddWithValue("@saleid", saleidstring)
                         SQLCmd.Parameters.AddWithValue("@date", CStr(datetoday))
                         SQLCmd.Parameters.AddWithValue("@customer", customeridtext.ToString)
-                        SQLCmd.Parameters.AddWithValue("@number", itemqty.ToString)
-                        SQLCmd.Parameters.AddWithValue("@stockid", stockid.ToString)
+                        SQLCmd.Parameters.AddWithValue("@number", itemqty)
+                        SQLCmd.Parameters.AddWithValue("@stockid", stockid)
                         SQLCmd.Parameters.AddWithValue("@stockitem", stockname.ToString)
                         SQLCmd.Parameters.AddWithValue("@priceper", stockprice)
                         SQLCmd.Parameters.AddWithValue("@totalaftergst", total)
@@ -187,8 +187,8 @@ Private companyname As String
                         Updatesql()
                     End Try
 
-                    Dim stockprice2 As Decimal = 0.0
-                    Dim stockqty As String = "0"
+                    Dim stockcost As Decimal = 0.0
+                    Dim stockcostper As String = "0"
                     Dim stocksupplier As String = "N/A"
                     Dim stocktype As String = "N/A"
                     Try
@@ -198,8 +198,8 @@ Private companyname As String
                         SQLCmd.Parameters.AddWithValue("@id", stockid)
                         Dim SQLReadStock As SqlDataReader = SQLCmd.ExecuteReader
                         While SQLReadStock.Read()
-                            stockprice2 = SQLReadStock.GetDecimal(0) * Integer.Parse(itemqty)
-                            stockqty = SQLReadStock.GetDecimal(0).ToString
+                            stockcost = SQLReadStock.GetDecimal(0) * Integer.Parse(itemqty)
+                            stockcostper = SQLReadStock.GetDecimal(0).ToString
                             stocksupplier = SQLReadStock.GetString(1)
                             stocktype = SQLReadStock.GetString(2)
                         End While
@@ -210,12 +210,12 @@ Private companyname As String
                 Next
             Catch ex As SqlException
                 SQLConn.Close()
-                SQLattempt = Int32.Parse(SQLattempt) + 1
+                SQLattempt = SQLattempt + 1
                 Updatesql()
             End Try
 
             ' The receipt opens only when the header and every cart line are stored.
-            If Int32.Parse(SQLattempt) < 5 Then Response.Redirect("Receipt.aspx")
+            If SQLattempt < 5 Then Response.Redirect("Receipt.aspx")
         Else
             ' The script shows the error, then opens the contact page.
             ScriptManager.RegisterStartupScript(Me, Me.GetType(), "Error", "alert('ERROR: Your payment has not been processed correctly. Please contact the administrator.');window.location='Contact.aspx';", True)
