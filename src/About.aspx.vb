@@ -26,7 +26,7 @@ Public Class About
         ' stay Nothing.
         While r.Read()
             ' Ordinals follow the table's column order under SELECT *.
-            logo = r.GetString(1).ToString()
+            logo = r.GetString(1)
             about = r.GetString(2)
 
         End While

@@ -48,11 +48,11 @@ Public Class Account_orders
         ' The session value is late-bound and must be a "|"-separated string with at least six
         ' fields: 0 is the numeric customer id, 1 the email, 4 and 5 the first and last names. If
         ' field 0 is not an integer, Integer.Parse throws.
-        Dim moo As Object = System.Web.HttpContext.Current.Session("user").split("|")
-        userid = Integer.Parse(moo(0))
-        email = moo(1)
-        firstname = moo(4)
-        lastname = moo(5)
+        Dim userfields As Object = System.Web.HttpContext.Current.Session("user").split("|")
+        userid = Integer.Parse(userfields(0))
+        email = userfields(1)
+        firstname = userfields(4)
+        lastname = userfields(5)
 
         SQLConn.ConnectionString = ConnString
         ' Sales are listed in ascending saleid order.
@@ -60,7 +60,6 @@ Public Class Account_orders
         SQLCmd.Parameters.AddWithValue("@customerid", userid)
         SQLConn.Open()
         Dim SQLRd As SqlClient.SqlDataReader = SQLCmd.ExecuteReader
-        Dim readeruse As Boolean = False
         Dim Table1 As New Table
         Table1.BorderStyle = BorderStyle.NotSet
         Table1.BorderWidth = 0
@@ -285,14 +284,14 @@ Public Class Account_orders
             ' columns.
             Do While SQLRd2.Read
                 Dim tr3 As New TableRow
-                Dim nitemora = SQLRd2.Item("stockitem")
+                Dim stockitem = SQLRd2.Item("stockitem")
                 Dim numberordered = SQLRd2.Item("number")
                 Dim priceper = SQLRd2.Item("priceper")
                 Dim totalhere = SQLRd2.Item("totalaftergst")
 
 
                 Dim tc3a As New TableCell
-                tc3a.Text = "Item: " & System.Web.HttpUtility.HtmlEncode(nitemora)
+                tc3a.Text = "Item: " & System.Web.HttpUtility.HtmlEncode(stockitem)
                 tc3a.Font.Bold = True
                 tc3a.ColumnSpan = 2
                 Dim tc3b As New TableCell

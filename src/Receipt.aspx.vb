@@ -38,15 +38,15 @@ Public Class Receipt
         ' The "user" session string is pipe-delimited and needs at least 11 fields, because index
         ' 10 is read.
         Dim usrinfo = HttpContext.Current.Session.Item("user").split("|")
-        Dim customername As String = usrinfo(0)
+        Dim customerid As String = usrinfo(0)
         Dim billname = usrinfo(4) + " " + usrinfo(5)
-        Dim billaddress As String = usrinfo(10)
+        Dim billphone As String = usrinfo(10)
         Dim useremail = usrinfo(1)
 
         ' Fields are read in the order name, address, city, state, country, phone, email.
         Dim shpinfo = HttpContext.Current.Session.Item("shippinginfo").split("|")
         Dim shipname = shpinfo(0)
-        Dim saddres = shpinfo(1)
+        Dim shipaddress = shpinfo(1)
         Dim shipcity = shpinfo(2)
         Dim shipstate = shpinfo(3)
         Dim shipcountry = shpinfo(4)
@@ -69,7 +69,7 @@ Public Class Receipt
         End If
         ' fill out shipping info
         sname.Text = shipname
-        saddress.Text = saddres
+        saddress.Text = shipaddress
         sstate.Text = shipstate
         scity.Text = shipcity
         sphone.Text = shipphone
