@@ -29,8 +29,8 @@ Public Class Account_orders
     Dim paymenttype As String
     Dim processing As String
     Dim etntotal As String
-    Public shippingcompanyx As String
-    Public shippingdatex As String
+    Public shippingcompany As String
+    Public shippingdate As String
     Public shippingtracking As String
     Public shippingwebsite As String
     Protected Sub Button4_Click(sender As Object, e As EventArgs)
@@ -78,8 +78,8 @@ Public Class Account_orders
             processing = SQLRd.Item("proccessing")
             etntotal = SQLRd.Item("etntotal")
             dates = SQLRd.Item("date")
-            shippingcompanyx = SQLRd.Item("deliveryname")
-            shippingdatex = SQLRd.Item("deliverydate")
+            shippingcompany = SQLRd.Item("deliveryname")
+            shippingdate = SQLRd.Item("deliverydate")
             shippingtracking = SQLRd.Item("deliverytracking")
             shippingwebsite = SQLRd.Item("deliverywebsite")
             ' This is set on every sale, but the value is always the same.
@@ -187,11 +187,11 @@ Public Class Account_orders
             Dim tc1j As New TableCell
             tc1j.Text = System.Web.HttpUtility.HtmlEncode(etntotal)
             Dim tc1k As New TableCell
-            tc1k.Text = System.Web.HttpUtility.HtmlEncode(shippingcompanyx)
+            tc1k.Text = System.Web.HttpUtility.HtmlEncode(shippingcompany)
             Dim tc1l As New TableCell
             tc1l.Text = System.Web.HttpUtility.HtmlEncode(shippingtracking)
             Dim tc1m As New TableCell
-            tc1m.Text = System.Web.HttpUtility.HtmlEncode(shippingdatex)
+            tc1m.Text = System.Web.HttpUtility.HtmlEncode(shippingdate)
             tc1m.Width = Unit.Pixel(200)
             tc1m.Wrap = False
             Dim tc1n As New TableCell
